@@ -45,9 +45,9 @@ Public Class Form1
             If tmp.R = 0 And tmp.G = 0 And tmp.B = 0 Then
                 palet.Entries(i) = Color.Transparent
             Else
-                ' Swaps the red and blue channels and forces full opacity, so entry (10,20,30)
-                ' becomes (30,20,10) at alpha 255.
-                palet.Entries(i) = Color.FromArgb(255, tmp.B, tmp.G, tmp.R)
+                ' Keeps the entry's own colour and forces full opacity, so entry (10,20,30)
+                ' stays (10,20,30) at alpha 255.
+                palet.Entries(i) = Color.FromArgb(255, tmp.R, tmp.G, tmp.B)
             End If
         Next
         bmp2 = bmp.Clone
@@ -72,7 +72,7 @@ Public Class Form1
             If tmp.R = 0 And tmp.G = 0 And tmp.B = 0 Then
                 palet.Entries(i) = Color.Transparent
             Else
-                palet.Entries(i) = Color.FromArgb(255, tmp.B, tmp.G, tmp.R)
+                palet.Entries(i) = Color.FromArgb(255, tmp.R, tmp.G, tmp.B)
             End If
         Next
         bmp2 = bmp.Clone
