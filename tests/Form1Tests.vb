@@ -1,4 +1,4 @@
-' Each test works in a fresh temporary folder with its own plmm.jpg, shows a real Form1 and
+' Each test works in a fresh temporary folder with a plmm.jpg of its own, shows a real Form1 and
 ' clicks its buttons as a user would.
 Public Class Form1Tests
     Implements IDisposable
