@@ -15,7 +15,6 @@ Public Class Form1
         Dim ms As New MemoryStream
         bmp.Save(ms, ImageFormat.Gif)
         image2 = Image.FromStream(ms)
-        ms.Dispose()
         Me.PictureBox2.Image = image2
 
     End Sub
@@ -32,7 +31,7 @@ Public Class Form1
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
 
-        Dim bmp As New Bitmap("out1.gif")
+        Dim bmp As New Bitmap(New MemoryStream(File.ReadAllBytes("out1.gif")))
         Me.PictureBox1.Image = bmp
         Dim bmp2 As Bitmap
 
@@ -61,7 +60,7 @@ Public Class Form1
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
 
-        Dim bmp As New Bitmap("out1.gif")
+        Dim bmp As New Bitmap(New MemoryStream(File.ReadAllBytes("out1.gif")))
         Me.PictureBox1.Image = bmp
         Dim bmp2 As Bitmap
 
@@ -87,7 +86,7 @@ Public Class Form1
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
 
-        Dim bmp As New Bitmap("out1.gif")
+        Dim bmp As New Bitmap(New MemoryStream(File.ReadAllBytes("out1.gif")))
         Me.PictureBox1.Image = bmp
         Dim bmp2 As Bitmap
 
@@ -127,7 +126,7 @@ Public Class Form1
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
 
-        Dim bmp As New Bitmap("out1.gif")
+        Dim bmp As New Bitmap(New MemoryStream(File.ReadAllBytes("out1.gif")))
         Me.PictureBox1.Image = bmp
         Dim bmp2 As Bitmap
 
@@ -158,7 +157,6 @@ Public Class Form1
         bmp2.Dispose()
 
         Dim img As Bitmap = Image.FromStream(ms)
-        ms.Dispose()
 
         Me.PictureBox2.Image = img
 
@@ -167,7 +165,7 @@ Public Class Form1
 
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
 
-        Dim bmp As New Bitmap("out1.gif")
+        Dim bmp As New Bitmap(New MemoryStream(File.ReadAllBytes("out1.gif")))
         Me.PictureBox1.Image = bmp
         Dim bmp2 As Bitmap
 
@@ -209,7 +207,7 @@ Public Class Form1
 
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
 
-        Dim bmp As New Bitmap("out1.gif")
+        Dim bmp As New Bitmap(New MemoryStream(File.ReadAllBytes("out1.gif")))
         Me.PictureBox1.Image = bmp
         Dim bmp2 As Bitmap
 
